@@ -164,7 +164,7 @@ Public Class clsDataGridViewPrinter
     End With
 
     '印刷マージンの設定
-    With m_objPrinterDoc.PrinterSettings.DefaultPageSettings.Margins
+    With m_objPrinterDoc.DefaultPageSettings.Margins
       ' Margin values are in hundredths of an inch, so 50 is half an inch on each side.
       .Left = 50
       .Top = 50
@@ -203,6 +203,12 @@ Public Class clsDataGridViewPrinter
 
   Public Sub Print(Optional ByVal DocumentName As String = "ﾃﾞｰﾀ表")
     m_subPrint(True, DocumentName)
+
+  End Sub
+
+  Public Sub Preview(Optional ByVal DocumentName As String = "ﾃﾞｰﾀ表")
+    m_objPrinterDoc.DocumentName = DocumentName
+    m_objPrintPreview.ShowDialog()
 
   End Sub
 
