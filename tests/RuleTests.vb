@@ -6,8 +6,9 @@ Imports TestGridPrint
 Imports Xunit
 
 ''' <summary>
-''' clsDataGridViewPrinter's page rules, read off the pages that its document renders. The page is
-''' 827 by 1169 with margins of 50, so the margin band runs from 50 to 777 across and 50 to 1119 down.
+''' clsDataGridViewPrinter's page rules, read off the pages that its document renders. The stand-in
+''' printer's A4 page is 827 by 1169 with margins of 50, so the margin band runs from 50 to 777 across
+''' and 50 to 1119 down.
 ''' </summary>
 Public Class RuleTests
 
