@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # The stand-in printer: Debian's CUPS with a CUPS-PDF queue as the default printer, so that
 # the programs find a printer on a machine that has none. Each print job becomes a PDF file
-# (under ~/PDF, or /var/spool/cups-pdf/ANONYMOUS for root).
+# in the printing user's ~/PDF.
 set -e
 if ! command -v cupsd >/dev/null || [ ! -f /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd ]; then
   apt-get update

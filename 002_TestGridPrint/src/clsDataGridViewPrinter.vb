@@ -443,8 +443,7 @@ Public Class clsDataGridViewPrinter
     If dlgPrint.ShowDialog = DialogResult.OK Then
       m_objPrinterDoc.PrinterSettings = dlgPrint.PrinterSettings
       If IsPrint Then
-        m_objPrinterDoc.DocumentName = DocumentName
-        m_objPrintPreview.ShowDialog()
+        Preview(DocumentName)
       End If
     End If
   End Sub
