@@ -56,6 +56,10 @@ Public Class RuleTests
     Assert.Equal(250, lines.First)
     Assert.InRange(lines.Last, 819 - view.RowTemplate.Height, 819)
     Assert.Equal(50, Scan(pages(1), 100, 0, 0, 1).First)
+    ' A band too narrow for any row still takes one row a page, so printing ends.
+    Dim tight As New clsDataGridViewPrinter(Grid({100}, EmptyRows(3)))
+    AddHandler tight.BeforePrintPage, Sub(ByRef sender As Object, ByRef e As clsDataGridViewPrinter.BeforePrintPageEventArgs) If e.PageNum <= 3 Then e.VirticalEndPosition = e.MarginBounds.Top + 10
+    Assert.Equal(3, Render(tight).Length)
   End Sub
 
   <Fact>
@@ -79,6 +83,10 @@ Public Class RuleTests
       Dim written As IEnumerable(Of Integer) = Enumerable.Range(0, 5).Where(Function(k) Not InkBounds(page, New Rectangle(52, RowTop(view, k) + 3, 40, view.RowTemplate.Height - 6)).IsEmpty)
       Assert.Equal(If(joint, {0, 2}, {0, 1, 2}), written)
     Next
+    ' A run that crosses a page break shows its value again on the new page, in every column.
+    Dim paged As DataGridView = Grid({100, 100}, Enumerable.Range(0, 60).Select(Function(k) New Object() {k, "a"}).ToArray)
+    Dim second As Bitmap = Render(New clsDataGridViewPrinter(paged))(1)
+    Assert.False(InkBounds(second, New Rectangle(152, RowTop(paged, 0) + 3, 40, paged.RowTemplate.Height - 6)).IsEmpty)
   End Sub
 
   <Fact>
@@ -108,6 +116,8 @@ Public Class RuleTests
     ' Twenty digits fit their cell in a smaller font than one digit.
     Assert.InRange(text(3).Right, 360, 450)
     Assert.True(text(3).Height < text(0).Height)
+    ' Text that would shrink below a pixel is still printed, at the smallest size.
+    Assert.Single(Render(New clsDataGridViewPrinter(Grid({5}, New Object() {New String("8"c, 40)}))))
   End Sub
 
 End Class

@@ -46,6 +46,7 @@ Public Class MainForm
             ' on the first page only.
             e.VirticalStartPosition = e.MarginBounds.Top + 180
             e.Graphics.DrawString("TEST", titleFont, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top)
+            titleFont.Dispose()
         End If
         'ﾍﾟｰｼﾞ番号
         Dim pageNumFont As New Font(Me.Font.FontFamily, 32, GraphicsUnit.Pixel)
@@ -53,6 +54,7 @@ Public Class MainForm
         ' number is drawn 2 px below that line.
         e.VirticalEndPosition = e.MarginBounds.Bottom - 32 - 5
         e.Graphics.DrawString(e.PageNum.ToString, pageNumFont, Brushes.Black, (e.MarginBounds.Left + e.MarginBounds.Right) / 2, e.VirticalEndPosition + 2)
+        pageNumFont.Dispose()
     End Sub
 
 End Class

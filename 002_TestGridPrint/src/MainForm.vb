@@ -55,6 +55,7 @@ Public Partial Class MainForm
             e.VirticalStartPosition = e.MarginBounds.Top + 180
 
             e.Graphics.DrawString("TEST", titleFont, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top)
+            titleFont.Dispose()
 
         End If
 
@@ -65,6 +66,7 @@ Public Partial Class MainForm
         e.VirticalEndPosition = CInt(e.MarginBounds.Bottom - myFont.SizeInPoints - 5)
 
         e.Graphics.DrawString(CStr(e.PageNum), myFont, Brushes.Black, CSng((e.MarginBounds.Left + e.MarginBounds.Right) / 2.0), CSng(e.VirticalEndPosition + 2))
+        myFont.Dispose()
 
     End Sub
 

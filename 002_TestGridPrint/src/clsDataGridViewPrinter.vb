@@ -221,7 +221,7 @@ Public Class clsDataGridViewPrinter
     m_intNowPage = 0
     m_intIndx = 0
     For Each col As DataGridViewColumn In m_objGrid.Columns
-      m_intWidth += col.Width
+      If col.Visible Then m_intWidth += col.Width
     Next
   End Sub
 
@@ -235,8 +235,8 @@ Public Class clsDataGridViewPrinter
   Private Sub m_objPrinterDoc_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs)
     Dim subX As Single
     Dim subY As Single
-    ' This starts True on every page, so the first top border drawn on a page is not dropped for
-    ' joining. It is cleared once a top border has been drawn.
+    ' This starts True on every page, so no top border of the page's first row is dropped for
+    ' joining. It is cleared once that row has been drawn.
     Dim m_blCellOverBefore As Boolean = True
     Dim CellText As String
     Dim Cell_BackColor As Color
@@ -283,6 +283,7 @@ Public Class clsDataGridViewPrinter
     'For each column in the DataGridview
     '列見出しを印刷する。
     For i As Integer = 0 To m_objGrid.Columns.Count - 1
+      If Not m_objGrid.Columns(i).Visible Then Continue For
       Dim Cell_Range As New RectangleF(subX, subY, m_objGrid.Columns(i).Width * Cell_dX, m_objGrid.ColumnHeadersHeight * Cell_dX)
 
       CellText = m_objGrid.Columns(i).HeaderText
@@ -308,6 +309,7 @@ Public Class clsDataGridViewPrinter
         End If
         .DrawRectangle(Pens.Black, Cell_Range.Left, Cell_Range.Top, Cell_Range.Width, Cell_Range.Height)
       End With
+      NewFont.Dispose()
       ' The x position advances by the truncated width, so each column starts on a whole unit.
       subX += Int(m_objGrid.Columns(i).Width * Cell_dX)
     Next
@@ -328,13 +330,15 @@ Public Class clsDataGridViewPrinter
       End If
 
       '１行分の印刷ができない場合には、改ページする。
-      If subY + Cell_dRowHeight > Cell_dY Then
+      ' A row that does not fit even as the page's first row is printed anyway, so printing ends.
+      If subY + Cell_dRowHeight > Cell_dY AndAlso Not m_blCellOverBefore Then
         e.HasMorePages = True
         Exit Sub
       End If
 
       subX = 0!
       For i As Integer = 0 To m_objGrid.Columns.Count - 1
+        If Not m_objGrid.Columns(i).Visible Then Continue For
 
         '行背景色、罫線の設定
         Cell_DrowRange = New RectangleF(subX, subY, m_objGrid.Columns(i).Width * Cell_dX, m_objGrid.Rows(m_intIndx).Height * Cell_dX)
@@ -363,7 +367,6 @@ Public Class clsDataGridViewPrinter
             .DrawLine(Pens.Black, Cell_DrowRange.Left, Cell_DrowRange.Top, Cell_DrowRange.Left + Cell_DrowRange.Width, Cell_DrowRange.Top)
             ' Only the first cell of a joined run gets its value printed.
             Cell_DrowTop = True
-            m_blCellOverBefore = False
           Else
             Cell_DrowTop = False
           End If
@@ -420,10 +423,13 @@ Public Class clsDataGridViewPrinter
                 .DrawString(RowCellText, Cell_DrowFont, Brushes.Black, Cell_DrowRange_Bold, Cell_DrowStringFormat)
               End If
             End If
+            Cell_DrowFont.Dispose()
+            Cell_DrowStringFormat.Dispose()
           End If
         End With
         subX += Int(m_objGrid.Columns(i).Width * Cell_dX)
       Next
+      m_blCellOverBefore = False
 
       subY += Cell_dRowHeight
       m_intIndx += 1
@@ -461,8 +467,8 @@ Public Class clsDataGridViewPrinter
 
     Dim ret_font As Font
     Dim draw_Hitei As Integer
-    ' A box 2 or less in height gives a size of zero or below, which the Font constructor rejects.
-    draw_Hitei = CInt(sz.Height) - 2
+    ' The size is kept at 1 or more, because the Font constructor rejects zero and below.
+    draw_Hitei = Math.Max(CInt(sz.Height) - 2, 1)
 
     ret_font = New Font(basefont.FontFamily, draw_Hitei, GraphicsUnit.Pixel)
 
@@ -473,7 +479,8 @@ Public Class clsDataGridViewPrinter
     If s.Width < sz.Width Then Return ret_font
 
     'テキストの幅がセル幅に収まるようにフォントの大きさを小さくする
-    draw_Hitei = (draw_Hitei * sz.Width) / s.Width
+    draw_Hitei = Math.Max((draw_Hitei * sz.Width) / s.Width, 1)
+    ret_font.Dispose()
     ret_font = New Font(basefont.FontFamily, draw_Hitei, GraphicsUnit.Pixel)
 
     Return ret_font
