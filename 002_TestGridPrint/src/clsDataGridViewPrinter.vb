@@ -15,10 +15,10 @@ Public Class clsDataGridViewPrinter
     Inherits PrintPageEventArgs
 
     '縦方向の開始位置をページの上端からの距離で表す。
-    Private m_sngVirticalStartPosition As Integer
+    Private m_intVirticalStartPosition As Integer
 
     '縦方向の終了位置をページの上端からの距離で表す。
-    Private m_sngVirticalEndPosition As Integer
+    Private m_intVirticalEndPosition As Integer
 
     '現在印刷中の印刷ページ番号を表す。
     Private m_intPageNum As Integer
@@ -33,17 +33,17 @@ Public Class clsDataGridViewPrinter
     '縦方向の印刷開始位置を取得、設定する。
     Public Property VirticalStartPosition() As Integer
       Get
-        Return (m_sngVirticalStartPosition)
+        Return (m_intVirticalStartPosition)
       End Get
       Set(ByVal value As Integer)
-        m_sngVirticalStartPosition = value
+        m_intVirticalStartPosition = value
         ' Values outside the margin area are clamped to its top or bottom, so the band never
         ' leaves the printable area.
-        If m_sngVirticalStartPosition < MyBase.MarginBounds.Top Then
-          m_sngVirticalStartPosition = MyBase.MarginBounds.Top
+        If m_intVirticalStartPosition < MyBase.MarginBounds.Top Then
+          m_intVirticalStartPosition = MyBase.MarginBounds.Top
         End If
-        If m_sngVirticalStartPosition > MyBase.MarginBounds.Bottom Then
-          m_sngVirticalStartPosition = MyBase.MarginBounds.Bottom
+        If m_intVirticalStartPosition > MyBase.MarginBounds.Bottom Then
+          m_intVirticalStartPosition = MyBase.MarginBounds.Bottom
         End If
       End Set
     End Property
@@ -51,15 +51,15 @@ Public Class clsDataGridViewPrinter
     '縦方向の印刷終了位置を取得、設定する。
     Public Property VirticalEndPosition() As Integer
       Get
-        Return (m_sngVirticalEndPosition)
+        Return (m_intVirticalEndPosition)
       End Get
       Set(ByVal value As Integer)
-        m_sngVirticalEndPosition = value
-        If m_sngVirticalEndPosition < MyBase.MarginBounds.Top Then
-          m_sngVirticalEndPosition = MyBase.MarginBounds.Top
+        m_intVirticalEndPosition = value
+        If m_intVirticalEndPosition < MyBase.MarginBounds.Top Then
+          m_intVirticalEndPosition = MyBase.MarginBounds.Top
         End If
-        If m_sngVirticalEndPosition > MyBase.MarginBounds.Bottom Then
-          m_sngVirticalEndPosition = MyBase.MarginBounds.Bottom
+        If m_intVirticalEndPosition > MyBase.MarginBounds.Bottom Then
+          m_intVirticalEndPosition = MyBase.MarginBounds.Bottom
         End If
       End Set
     End Property
@@ -69,8 +69,8 @@ Public Class clsDataGridViewPrinter
       MyBase.New(graphics, marginBounds, pageBounds, pageSetteings)
       ' Both positions start at the margin edges, so a handler that changes nothing leaves the
       ' full page in use.
-      m_sngVirticalStartPosition = marginBounds.Top
-      m_sngVirticalEndPosition = marginBounds.Bottom
+      m_intVirticalStartPosition = marginBounds.Top
+      m_intVirticalEndPosition = marginBounds.Bottom
       m_intPageNum = pagenum
     End Sub
 
