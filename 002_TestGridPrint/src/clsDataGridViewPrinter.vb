@@ -237,7 +237,7 @@ Public Class clsDataGridViewPrinter
     Dim subY As Single
     ' This starts True on every page, so no top border of the page's first row is dropped for
     ' joining. It is cleared once that row has been drawn.
-    Dim m_blCellOverBefore As Boolean = True
+    Dim blPageFirstRow As Boolean = True
     Dim CellText As String
     Dim Cell_BackColor As Color
     Dim Cell_ForeColor As Color
@@ -331,7 +331,7 @@ Public Class clsDataGridViewPrinter
 
       '１行分の印刷ができない場合には、改ページする。
       ' A row that does not fit even as the page's first row is printed anyway, so printing ends.
-      If subY + Cell_dRowHeight > Cell_dY AndAlso Not m_blCellOverBefore Then
+      If subY + Cell_dRowHeight > Cell_dY AndAlso Not blPageFirstRow Then
         e.HasMorePages = True
         Exit Sub
       End If
@@ -359,7 +359,7 @@ Public Class clsDataGridViewPrinter
           End If
 
           '上罫線を引く。
-          If Not m_blJointUpperCell OrElse m_blCellOverBefore _
+          If Not m_blJointUpperCell OrElse blPageFirstRow _
             OrElse m_intIndx = 0 _
             OrElse IsNothing(m_objGrid.Rows(m_intIndx - 1).Cells(i).Value) _
             OrElse IsNothing(m_objGrid.Rows(m_intIndx).Cells(i).Value) _
@@ -429,7 +429,7 @@ Public Class clsDataGridViewPrinter
         End With
         subX += Int(m_objGrid.Columns(i).Width * Cell_dX)
       Next
-      m_blCellOverBefore = False
+      blPageFirstRow = False
 
       subY += Cell_dRowHeight
       m_intIndx += 1
