@@ -466,11 +466,11 @@ Public Class clsDataGridViewPrinter
                                    , ByVal sz As SizeF) As Font
 
     Dim ret_font As Font
-    Dim draw_Hitei As Integer
+    Dim draw_PixelSize As Integer
     ' The size is kept at 1 or more, because the Font constructor rejects zero and below.
-    draw_Hitei = Math.Max(CInt(sz.Height) - 2, 1)
+    draw_PixelSize = Math.Max(CInt(sz.Height) - 2, 1)
 
-    ret_font = New Font(basefont.FontFamily, draw_Hitei, GraphicsUnit.Pixel)
+    ret_font = New Font(basefont.FontFamily, draw_PixelSize, GraphicsUnit.Pixel)
 
     'テキストの大きさを測定する
     Dim s As SizeF = g.MeasureString(txt, ret_font)
@@ -479,9 +479,9 @@ Public Class clsDataGridViewPrinter
     If s.Width < sz.Width Then Return ret_font
 
     'テキストの幅がセル幅に収まるようにフォントの大きさを小さくする
-    draw_Hitei = Math.Max((draw_Hitei * sz.Width) / s.Width, 1)
+    draw_PixelSize = Math.Max((draw_PixelSize * sz.Width) / s.Width, 1)
     ret_font.Dispose()
-    ret_font = New Font(basefont.FontFamily, draw_Hitei, GraphicsUnit.Pixel)
+    ret_font = New Font(basefont.FontFamily, draw_PixelSize, GraphicsUnit.Pixel)
 
     Return ret_font
 
