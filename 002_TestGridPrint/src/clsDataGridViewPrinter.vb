@@ -407,20 +407,20 @@ Public Class clsDataGridViewPrinter
             End Select
             If Cell_DrowTop Then
               'セルを出力する。
-              Dim Cell_DrowRange_Bold As New RectangleF(Cell_DrowRange.Left, Cell_DrowRange.Top + Cell_DrowRange.Height / 2 - Cell_DrowFont.SizeInPoints / 2 - 2, Cell_DrowRange.Width, Cell_DrowRange.Height)
+              Dim Cell_DrowTextRange As New RectangleF(Cell_DrowRange.Left, Cell_DrowRange.Top + Cell_DrowRange.Height / 2 - Cell_DrowFont.SizeInPoints / 2 - 2, Cell_DrowRange.Width, Cell_DrowRange.Height)
               If m_blDrawColor Then
                 'セル文字色に指定がある場合色指定あり
-                Dim Cell_ForeColor_Bold As Color = m_objGrid.Rows(m_intIndx).Cells(i).Style.ForeColor
-                If Cell_ForeColor_Bold = Color.Empty Then
-                  Cell_ForeColor_Bold = m_objGrid.Rows(m_intIndx).DefaultCellStyle.ForeColor
-                  If Cell_ForeColor_Bold = Color.Empty Then
-                    Cell_ForeColor_Bold = m_objGrid.DefaultCellStyle.ForeColor
+                Dim Cell_DrowForeColor As Color = m_objGrid.Rows(m_intIndx).Cells(i).Style.ForeColor
+                If Cell_DrowForeColor = Color.Empty Then
+                  Cell_DrowForeColor = m_objGrid.Rows(m_intIndx).DefaultCellStyle.ForeColor
+                  If Cell_DrowForeColor = Color.Empty Then
+                    Cell_DrowForeColor = m_objGrid.DefaultCellStyle.ForeColor
                   End If
                 End If
-                .DrawString(RowCellText, Cell_DrowFont, New SolidBrush(Cell_ForeColor_Bold), Cell_DrowRange_Bold, Cell_DrowStringFormat)
+                .DrawString(RowCellText, Cell_DrowFont, New SolidBrush(Cell_DrowForeColor), Cell_DrowTextRange, Cell_DrowStringFormat)
 
               Else
-                .DrawString(RowCellText, Cell_DrowFont, Brushes.Black, Cell_DrowRange_Bold, Cell_DrowStringFormat)
+                .DrawString(RowCellText, Cell_DrowFont, Brushes.Black, Cell_DrowTextRange, Cell_DrowStringFormat)
               End If
             End If
             Cell_DrowFont.Dispose()
