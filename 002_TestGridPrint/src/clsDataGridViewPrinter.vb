@@ -241,11 +241,11 @@ Public Class clsDataGridViewPrinter
     Dim CellText As String
     Dim Cell_BackColor As Color
     Dim Cell_ForeColor As Color
-    Dim Cell_dX As Double
+    Dim Cell_Scale As Double
     Dim Cell_DrowLower As Boolean
     Dim Cell_DrowRange As RectangleF
     Dim Cell_DrowBackColor As Color
-    Dim Cell_dY As Single
+    Dim Cell_Bottom As Single
     Dim Cell_DrowTop As Boolean    '上罫線を引いたセルにのみ値を印刷する。
 
 
@@ -263,28 +263,28 @@ Public Class clsDataGridViewPrinter
     e.Graphics.TranslateTransform(e.MarginBounds.Left, e.MarginBounds.Top)
     ' One scale factor is used for widths and heights, so cells keep their proportions. For
     ' example, a margin width of 700 with columns totalling 1400 gives 0.5.
-    Cell_dX = e.MarginBounds.Width / m_intWidth
+    Cell_Scale = e.MarginBounds.Width / m_intWidth
     ' With LimitMaxSize, a narrow grid is printed at no more than 1:1 instead of being enlarged.
     If m_blLimitMaxSize Then
-      If Cell_dX > 1 Then
-        Cell_dX = 1
+      If Cell_Scale > 1 Then
+        Cell_Scale = 1
       End If
     End If
-    ' Cell_dY is the lowest usable y. For example, with the margin running from 50 to 1050 and an
-    ' end position of 950, it becomes 900.
-    Cell_dY = e.MarginBounds.Height
+    ' Cell_Bottom is the lowest usable y. For example, with the margin running from 50 to 1050 and
+    ' an end position of 950, it becomes 900.
+    Cell_Bottom = e.MarginBounds.Height
     If objPageEventArgs.VirticalStartPosition > e.MarginBounds.Top Then
       subY = objPageEventArgs.VirticalStartPosition - e.MarginBounds.Top
     End If
     If objPageEventArgs.VirticalEndPosition < e.MarginBounds.Bottom Then
-      Cell_dY -= (e.MarginBounds.Bottom - objPageEventArgs.VirticalEndPosition)
+      Cell_Bottom -= (e.MarginBounds.Bottom - objPageEventArgs.VirticalEndPosition)
     End If
 
     'For each column in the DataGridview
     '列見出しを印刷する。
     For i As Integer = 0 To m_objGrid.Columns.Count - 1
       If Not m_objGrid.Columns(i).Visible Then Continue For
-      Dim Cell_Range As New RectangleF(subX, subY, m_objGrid.Columns(i).Width * Cell_dX, m_objGrid.ColumnHeadersHeight * Cell_dX)
+      Dim Cell_Range As New RectangleF(subX, subY, m_objGrid.Columns(i).Width * Cell_Scale, m_objGrid.ColumnHeadersHeight * Cell_Scale)
 
       CellText = m_objGrid.Columns(i).HeaderText
       Dim NewFont As Font = m_fncGetJustFont(e.Graphics, m_fntHeader, CellText, New SizeF(Cell_Range.Width, Cell_Range.Height))
@@ -311,19 +311,19 @@ Public Class clsDataGridViewPrinter
       End With
       NewFont.Dispose()
       ' The x position advances by the truncated width, so each column starts on a whole unit.
-      subX += Int(m_objGrid.Columns(i).Width * Cell_dX)
+      subX += Int(m_objGrid.Columns(i).Width * Cell_Scale)
     Next
-    subY += Int(m_objGrid.ColumnHeadersHeight * Cell_dX)
+    subY += Int(m_objGrid.ColumnHeadersHeight * Cell_Scale)
 
     '明細行を印刷する。
     Do While m_intIndx < m_objGrid.Rows.Count
 
       '1行の高さを取得
-      Dim Cell_dRowHeight As Single = Int(m_objGrid.Rows(m_intIndx).Height * Cell_dX)
+      Dim Cell_dRowHeight As Single = Int(m_objGrid.Rows(m_intIndx).Height * Cell_Scale)
 
       '次行の幅が足りない場合、下罫線を引く。
       '次行が結合を行う行の場合には、改行を予告する。
-      If m_intIndx < m_objGrid.Rows.Count - 1 AndAlso subY + Cell_dRowHeight + Int(m_objGrid.Rows(m_intIndx + 1).Height * Cell_dX) > Cell_dY Then
+      If m_intIndx < m_objGrid.Rows.Count - 1 AndAlso subY + Cell_dRowHeight + Int(m_objGrid.Rows(m_intIndx + 1).Height * Cell_Scale) > Cell_Bottom Then
         Cell_DrowLower = True
       Else
         Cell_DrowLower = False
@@ -331,7 +331,7 @@ Public Class clsDataGridViewPrinter
 
       '１行分の印刷ができない場合には、改ページする。
       ' A row that does not fit even as the page's first row is printed anyway, so printing ends.
-      If subY + Cell_dRowHeight > Cell_dY AndAlso Not blPageFirstRow Then
+      If subY + Cell_dRowHeight > Cell_Bottom AndAlso Not blPageFirstRow Then
         e.HasMorePages = True
         Exit Sub
       End If
@@ -341,7 +341,7 @@ Public Class clsDataGridViewPrinter
         If Not m_objGrid.Columns(i).Visible Then Continue For
 
         '行背景色、罫線の設定
-        Cell_DrowRange = New RectangleF(subX, subY, m_objGrid.Columns(i).Width * Cell_dX, m_objGrid.Rows(m_intIndx).Height * Cell_dX)
+        Cell_DrowRange = New RectangleF(subX, subY, m_objGrid.Columns(i).Width * Cell_Scale, m_objGrid.Rows(m_intIndx).Height * Cell_Scale)
 
         '背景色が設定されていれば背景色を設定する。
         With e.Graphics
@@ -427,7 +427,7 @@ Public Class clsDataGridViewPrinter
             Cell_DrowStringFormat.Dispose()
           End If
         End With
-        subX += Int(m_objGrid.Columns(i).Width * Cell_dX)
+        subX += Int(m_objGrid.Columns(i).Width * Cell_Scale)
       Next
       blPageFirstRow = False
 
