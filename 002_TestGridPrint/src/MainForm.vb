@@ -17,7 +17,7 @@ Public Partial Class MainForm
         For intRows = 0 To 99
             ' CChar keeps only the first character of intRows \ 3, so row 30 gets twenty "1"
             ' characters.
-            intRet = Me.dataGridView1.Rows.Add(New Object() {New [String](CChar((intRows \ 3).ToString), 20), intRows.ToString(), intRows.ToString(), intRows.ToString(), intRows.ToString(), intRows.ToString(), (intRows + 1).ToString()})
+            intRet = Me.dataGridView1.Rows.Add(New Object() {New String(CChar((intRows \ 3).ToString), 20), intRows.ToString(), intRows.ToString(), intRows.ToString(), intRows.ToString(), intRows.ToString(), (intRows + 1).ToString()})
 
             ' Rows.Add returns the new row's index, so rows 0, 15, 30 and so on get coloured.
             If (intRet Mod 15) = 0 Then
@@ -65,7 +65,7 @@ Public Partial Class MainForm
         ' is drawn 2 below this line.
         e.VirticalEndPosition = CInt(e.MarginBounds.Bottom - myFont.SizeInPoints - 5)
 
-        e.Graphics.DrawString(CStr(e.PageNum), myFont, Brushes.Black, CSng((e.MarginBounds.Left + e.MarginBounds.Right) / 2.0), CSng(e.VirticalEndPosition + 2))
+        e.Graphics.DrawString(CStr(e.PageNum), myFont, Brushes.Black, (e.MarginBounds.Left + e.MarginBounds.Right) / 2.0, e.VirticalEndPosition + 2)
         myFont.Dispose()
 
     End Sub
