@@ -44,7 +44,7 @@ Public Class MainForm
             Dim titleFont As New Font(Me.Font.FontFamily, 180, GraphicsUnit.Pixel)
             ' Moves the grid down by the 180 px title height so that rows start below the heading,
             ' on the first page only.
-            e.VirticalStartPosition = e.MarginBounds.Top + 180
+            e.VirticalStartPosition = e.MarginBounds.Top + titleFont.Size
             e.Graphics.DrawString("TEST", titleFont, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top)
             titleFont.Dispose()
         End If
@@ -52,7 +52,7 @@ Public Class MainForm
         Dim pageNumFont As New Font(Me.Font.FontFamily, 32, GraphicsUnit.Pixel)
         ' Reserves 32 px for the page-number font plus a 5 px gap above the bottom margin, and the
         ' number is drawn 2 px below that line.
-        e.VirticalEndPosition = e.MarginBounds.Bottom - 32 - 5
+        e.VirticalEndPosition = e.MarginBounds.Bottom - pageNumFont.Size - 5
         e.Graphics.DrawString(e.PageNum.ToString, pageNumFont, Brushes.Black, (e.MarginBounds.Left + e.MarginBounds.Right) / 2, e.VirticalEndPosition + 2)
         pageNumFont.Dispose()
     End Sub

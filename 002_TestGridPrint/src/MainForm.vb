@@ -52,7 +52,7 @@ Public Partial Class MainForm
             Dim titleFont As New Font(Me.Font.FontFamily, 180, GraphicsUnit.Pixel)
 
             ' The offset equals the 180-pixel title font size.
-            e.VirticalStartPosition = e.MarginBounds.Top + 180
+            e.VirticalStartPosition = e.MarginBounds.Top + titleFont.Size
 
             e.Graphics.DrawString("TEST", titleFont, Brushes.Black, e.MarginBounds.Left, e.MarginBounds.Top)
             titleFont.Dispose()
